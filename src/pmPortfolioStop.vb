@@ -161,8 +161,8 @@ Public Class pmPortProfitTarget
             bBlockTrading = True
             sMsg = "Base=" & currentLevel.ToString _
                    & ", Current=" & PortEq.Equity.ToString _
-                   & ", Profit=" & currentProfit.ToString("#0.00%") _
-                   & ", Target=" & dTarget.ToString("#0.00%")
+                   & ", Profit=" & If(asPercent, currentProfit.ToString("#0.00%"), currentProfit.ToString) _
+                   & ", Target=" & If(asPercent, dTarget.ToString("#0.00%"), dTarget.ToString)
             SetTriggerReason(sMsg)
         End If
 
@@ -259,8 +259,8 @@ Public Class pmPortStopLoss
             bBlockTrading = True
             sMsg = "Base=" & currentLevel.ToString _
                    & ", Current=" & PortEq.Equity.ToString _
-                   & ", Loss=" & currentLoss.ToString("#0.00%") _
-                   & ", Target=" & dTarget.ToString("#0.00%")
+                   & ", Loss=" & If(asPercent, currentLoss.ToString("#0.00%"), currentLoss.ToString) _
+                   & ", Target=" & If(asPercent, dTarget.ToString("#0.00%"), dTarget.ToString)
             SetTriggerReason(sMsg)
         End If
 

@@ -36,7 +36,7 @@ Public Class PortfolioStopTests
         Assert.Equal(sExpected, Feed(oStop, #11/2/2026#, 100000, dEquity))
         Assert.True(oStop.BlockTrading)
 
-        ' The reason is given on the crossing bar only; the block stays.
+        ' The reason is given only while profit is past the target; the block stays.
         Assert.Equal("", Feed(oStop, #11/4/2026#, 100000))
         Assert.True(oStop.BlockTrading)
     End Sub

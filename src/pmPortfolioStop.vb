@@ -18,7 +18,6 @@ Public Class pmPortPercentTrailing
     Public Overrides Function ProcessPortfolioBar(ByVal PortEq As pmInterface.pmExData.exPortfolioEquityRecord) _
                         As String
         Dim currentProfitPct As Double = 0
-        Dim alStops As New ArrayList
         Dim bTriggerStop As Boolean = False
         Dim sMsg As String
 
@@ -231,7 +230,6 @@ Public Class pmPortStopLoss
     Public Overrides Function ProcessPortfolioBar(ByVal PortEq As pmInterface.pmExData.exPortfolioEquityRecord) _
                         As String
         Dim currentLoss As Double = 0
-        Dim alStops As New ArrayList
         Dim bTriggerStop As Boolean = False
         Dim sMsg As String
 

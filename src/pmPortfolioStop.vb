@@ -179,12 +179,12 @@ Public Class pmPortProfitTarget
         ' fractional profit.
         If asPercent Then dTarget = dTarget / 100
 
-        Dim LossTargetString As String
+        Dim ProfitTargetString As String
         If asPercent Then
             ' Converts back to a percentage for display, e.g. 0.02 becomes "2.0%".
-            LossTargetString = (dTarget * 100).ToString("#0.0") & "%"
+            ProfitTargetString = (dTarget * 100).ToString("#0.0") & "%"
         Else
-            LossTargetString = dTarget.ToString
+            ProfitTargetString = dTarget.ToString
         End If
 
         Dim PeriodName As String
@@ -196,7 +196,7 @@ Public Class pmPortProfitTarget
         End Select
 
         StrategyDescription = String.Format(My.Resources.STR_STRATEGY_DESC_PORTFOLIO_PROFIT_TARGET_FORMAT,
-                                             LossTargetString, PeriodName)
+                                             ProfitTargetString, PeriodName)
     End Sub
 
     Protected Overrides Sub SetInitialValues()
